@@ -420,9 +420,9 @@ Public Class UC_ValisMain
             Try
                 DGV_04_PlotViewGeomDetails.ClearSelection()
 
-                Dim tableName As String = TREE_02_ObjectTypes.SelectedNode.Text
+                Dim tableName As String = Me.getVersionPrefix & TREE_02_ObjectTypes.SelectedNode.Text
 
-                ' The node text, without the version prefix, replaces "<TABLENAME>".
+                ' The node text with the version prefix in front, as the tables are named, replaces "<TABLENAME>".
                 Dim sqlTableQry As String = My.Settings.SQL_TableQueryUser.Replace("<TABLENAME>", tableName)
                 If DbConnect.fillDGV(sqlTableQry, DGV_04_PlotViewGeomDetails, tableName) Then
                     ' The Tag records which table the grid rows belong to, and the DRAW button
