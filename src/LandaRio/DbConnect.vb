@@ -200,8 +200,9 @@ Public Class DbConnect
 
         'get last error-nummer
         Dim tLastMsgID As Long = TORTERIOTools.TORTERIOMessaging.MessagesLastID(TORTERIOTools.TORTERIOMessaging.MsgTypes.All)
-        'get connection
-        Dim tDbConn As DbConnect = getDbConn(SendMsgBox:=False, UserName:=UserName, Pwd:=Pwd, IP:=IP, Port:=Port, SID:=SID, ResetConnection:=False)
+        'get a new connection: the bound text boxes have already put the values into the settings,
+        'so the shared connection would always match them and the check would test the old one
+        Dim tDbConn As DbConnect = getDbConn(SendMsgBox:=False, UserName:=UserName, Pwd:=Pwd, IP:=IP, Port:=Port, SID:=SID, ResetConnection:=True)
 
         'check result
         If (tDbConn IsNot Nothing) AndAlso (tDbConn.isValid) Then
