@@ -1171,11 +1171,9 @@ Public Class DbConnect
             Next
 
             'Autogenerate columns to false
+            ' The grid stays bound to the table: setting DataSource again would drop the generated
+            ' columns (Mono's grid does so even with autogeneration off), leaving no columns to show.
             DestDGV.AutoGenerateColumns = False
-            ' Autogeneration is off before rebinding, so the mixed set of columns is kept. Setting
-            ' DataSource to Nothing first makes the grid bind again.
-            DestDGV.DataSource = Nothing
-            DestDGV.DataSource = tDataTab
 
         Catch ex As Exception
             Call TORTERIOTools.TORTERIOMessaging.MessageAdd2(strMsg:="Error filling DataGridView", msgType:=TORTERIOTools.TORTERIOMessaging.MsgTypes.Err)
