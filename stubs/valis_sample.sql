@@ -67,7 +67,7 @@ INSERT INTO v_1_grafik VALUES
   (1, '{6,7,8}', 'LIN01', 5, 3), (2, '{9,10,11}', 'LIN02', 12, 3), (3, '{12,13,14,15,12}', 'LIN01', 33, 3),
   (4, '{16,17}', 'LIN02', 40, 3), (5, '{17,18}', 'LIN02', 40, 3), (6, '{18,19}', 'LIN02', 40, 3), (7, '{19,16}', 'LIN02', 40, 3);
 INSERT INTO v_1_besch VALUES
-  (1, 1100, 2055, 'S1', 'TXT01', 3, 3, 0), (2, 1020, 2100, E'Leitung Kai 1\nDN 200', 'TXT02', 2, 3, 30),
+  (1, 1100, 2055, 'S1', 'TXT01', 50, 3, 0), (2, 1020, 2100, E'Leitung Kai 1\nDN 200', 'TXT02', 2, 3, 30),
   (3, 610, 40, E'Rheinhafen\nLageplan 1:500', 'TXT02', 1, 2, 0);
 INSERT INTO v_1_symbol VALUES (1, 5, 'SYM01', 33, 3, 90);
 INSERT INTO v_1_flaeche VALUES (1, '{4,5,6,7}', 1, '{2}', 'FL01', 3, 3), (2, '{3}', 0, NULL, 'FL01', 3, 3);
