@@ -129,10 +129,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
 
         Public Overrides Sub TransformBy(transform As Matrix3d)
-            Dim f As Double = transform.ScaleFactor
             Position = Position.TransformBy(transform)
-            Rotation += transform.ZRotation
-            ScaleFactors = New Scale3d(ScaleFactors.X * f, ScaleFactors.Y * f, ScaleFactors.Z * f)
         End Sub
 
         ''' <summary>The insertion point stands for the block (the block files are blank placeholders).</summary>
@@ -187,8 +184,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
 
         Public Overrides Sub TransformBy(transform As Matrix3d)
-            Dim f As Double = transform.ScaleFactor
-            pVertices = pVertices.Select(Function(v) New Vertex With {.Point = transform.Apply(v.Point), .Bulge = v.Bulge, .StartWidth = v.StartWidth * f, .EndWidth = v.EndWidth * f}).ToList()
+            pVertices = pVertices.Select(Function(v) New Vertex With {.Point = transform.Apply(v.Point), .Bulge = v.Bulge, .StartWidth = v.StartWidth, .EndWidth = v.EndWidth}).ToList()
         End Sub
 
         Friend Overrides Function DefiningPoints() As IEnumerable(Of Point3d)
@@ -295,8 +291,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Public Overrides Sub TransformBy(transform As Matrix3d)
             Position = Position.TransformBy(transform)
-            Rotation += transform.ZRotation
-            Height *= transform.ScaleFactor
         End Sub
 
         ''' <summary>The text box, each character taken as wide as the text is high (there are no fonts here).</summary>
@@ -327,7 +321,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Public Overrides Sub TransformBy(transform As Matrix3d)
             Center = Center.TransformBy(transform)
-            Radius *= transform.ScaleFactor
         End Sub
 
         Friend Overrides Function DefiningPoints() As IEnumerable(Of Point3d)
@@ -367,20 +360,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End While
         End Sub
 
-        Public Sub ThawLayersInViewport(layerIds As IEnumerator)
-            While layerIds.MoveNext()
-                pFrozen.Remove(CType(layerIds.Current, ObjectId))
-            End While
-        End Sub
-
         Public Function IsLayerFrozenInViewport(layerId As ObjectId) As Boolean
             Return pFrozen.Contains(layerId)
         End Function
 
         Public Overrides Sub TransformBy(transform As Matrix3d)
             CenterPoint = CenterPoint.TransformBy(transform)
-            Width *= transform.ScaleFactor
-            Height *= transform.ScaleFactor
         End Sub
 
         Friend Overrides Function DefiningPoints() As IEnumerable(Of Point3d)

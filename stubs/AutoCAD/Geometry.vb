@@ -12,12 +12,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public ReadOnly Property Y As Double
         Public ReadOnly Property Z As Double
 
-        Public Shared ReadOnly Property Origin As Point3d
-            Get
-                Return New Point3d(0, 0, 0)
-            End Get
-        End Property
-
         Public Function DistanceTo(p As Point3d) As Double
             Return Math.Sqrt((p.X - X) ^ 2 + (p.Y - Y) ^ 2 + (p.Z - Z) ^ 2)
         End Function
@@ -75,7 +69,7 @@ Namespace Autodesk.AutoCAD.Geometry
         Public ReadOnly Property Z As Double
     End Structure
 
-    ''' <summary>An affine transformation: 3 rows of 4 numbers, the last column the translation.</summary>
+    ''' <summary>An affine transformation: 3 rows of 4 numbers, the last column the translation. The project only moves entities (Displacement), so entities transform their points alone.</summary>
     Public Structure Matrix3d
         Private ReadOnly m As Double()
 
@@ -99,43 +93,8 @@ Namespace Autodesk.AutoCAD.Geometry
             Return New Point2d(q.X, q.Y)
         End Function
 
-        ''' <summary>How much lengths grow (uniform transformations only).</summary>
-        Friend ReadOnly Property ScaleFactor As Double
-            Get
-                Return Math.Sqrt(E(0, 0) ^ 2 + E(1, 0) ^ 2 + E(2, 0) ^ 2)
-            End Get
-        End Property
-
-        ''' <summary>The angle the X axis turns by about Z.</summary>
-        Friend ReadOnly Property ZRotation As Double
-            Get
-                Return Math.Atan2(E(1, 0), E(0, 0))
-            End Get
-        End Property
-
         Public Shared Function Displacement(vector As Vector3d) As Matrix3d
             Return New Matrix3d({1.0, 0, 0, vector.X, 0, 1.0, 0, vector.Y, 0, 0, 1.0, vector.Z})
-        End Function
-
-        Public Shared Function Scaling(scaleAll As Double, center As Point3d) As Matrix3d
-            Dim t As Double = 1 - scaleAll
-            Return New Matrix3d({scaleAll, 0, 0, t * center.X, 0, scaleAll, 0, t * center.Y, 0, 0, scaleAll, t * center.Z})
-        End Function
-
-        Public Shared Function Rotation(angle As Double, axis As Vector3d, center As Point3d) As Matrix3d
-            Dim len As Double = Math.Sqrt(axis.X ^ 2 + axis.Y ^ 2 + axis.Z ^ 2)
-            Dim ux As Double = axis.X / len, uy As Double = axis.Y / len, uz As Double = axis.Z / len
-            Dim c As Double = Math.Cos(angle), s As Double = Math.Sin(angle), t As Double = 1 - c
-            Dim r As Double() = {t * ux * ux + c, t * ux * uy - s * uz, t * ux * uz + s * uy,
-                                 t * ux * uy + s * uz, t * uy * uy + c, t * uy * uz - s * ux,
-                                 t * ux * uz - s * uy, t * uy * uz + s * ux, t * uz * uz + c}
-            Dim v As New List(Of Double)
-            For row As Integer = 0 To 2 ' rotate about the centre: translation = centre - R * centre
-                v.AddRange({r(row * 3), r(row * 3 + 1), r(row * 3 + 2)})
-                Dim c0 As Double = If(row = 0, center.X, If(row = 1, center.Y, center.Z))
-                v.Add(c0 - (r(row * 3) * center.X + r(row * 3 + 1) * center.Y + r(row * 3 + 2) * center.Z))
-            Next
-            Return New Matrix3d(v.ToArray())
         End Function
     End Structure
 
