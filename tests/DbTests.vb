@@ -67,6 +67,13 @@ Public Class DbTests
     End Sub
 
     <Fact>
+    Public Sub PointLookup_AFailedLoadForAnotherProjectLeavesTheFirstProjectsPointsReadable()
+        Assert.Equal(1010.0, CDbl(DbConnect.getPoints("1", "V_1_")(0)("X")))
+        Assert.Null(DbConnect.getPoints("1", "V_9_"))
+        Assert.Equal(1010.0, CDbl(DbConnect.getPoints("1", "V_1_")(0)("X")))
+    End Sub
+
+    <Fact>
     Public Sub Messages_IdsGrow_AllPassesEveryFilter_ShowListsOnlyNewerMessagesOfThatType()
         OnUI(Sub()
                  MessageAdd2("info one", Nothing, MsgTypes.Info, False, Nothing)

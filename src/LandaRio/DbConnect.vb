@@ -381,6 +381,7 @@ Public Class DbConnect
             If pTableCached_PUNKT IsNot Nothing Then
                 pTableCached_PUNKT.Dispose()
                 pTableCached_PUNKT = Nothing
+                pTableCached_PUNKT_TableName = ""
             End If
 
             'open the dataTable
@@ -419,6 +420,7 @@ Public Class DbConnect
             If pTableCached_SYMBOL IsNot Nothing Then
                 pTableCached_SYMBOL.Dispose()
                 pTableCached_SYMBOL = Nothing
+                pTableCached_SYMBOL_TableName = ""
             End If
 
             'open the dataTable
@@ -456,6 +458,7 @@ Public Class DbConnect
             If pTableCached_GRAPHIC IsNot Nothing Then
                 pTableCached_GRAPHIC.Dispose()
                 pTableCached_GRAPHIC = Nothing
+                pTableCached_GRAPHIC_TableName = ""
             End If
 
             'open the dataTable
@@ -492,6 +495,7 @@ Public Class DbConnect
             If pTableCached_POLYGON IsNot Nothing Then
                 pTableCached_POLYGON.Dispose()
                 pTableCached_POLYGON = Nothing
+                pTableCached_POLYGON_TableName = ""
             End If
 
             'open the dataTable
@@ -528,6 +532,7 @@ Public Class DbConnect
             If pTableCached_BESCHRIFTUNG IsNot Nothing Then
                 pTableCached_BESCHRIFTUNG.Dispose()
                 pTableCached_BESCHRIFTUNG = Nothing
+                pTableCached_BESCHRIFTUNG_TableName = ""
             End If
 
             'open the dataTable
