@@ -29,6 +29,7 @@ Public Class PaletteTests
                  Dim uc As UC_ValisMain = OpenPalette()
                  Dim ok As List(Of String) = Dialogs(Sub() uc.CMD_04_ConnectionCheck.PerformClick())
                  Assert.Contains(ok, Function(s) s.Contains("Connection successful"))
+                 Assert.Contains(ok, Function(s) s.Contains("Connection successfull"))
 
                  uc.TXT_UserPwd.Text = "wrong"
                  Dim failed As List(Of String) = Dialogs(Sub() uc.CMD_04_ConnectionCheck.PerformClick())

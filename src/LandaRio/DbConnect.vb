@@ -218,6 +218,7 @@ Public Class DbConnect
                 tDbConn.pOraConn.Close()
                 'success
                 MsgBox("Connection successful")
+                connectionCheck = True
 
             Catch ex As Exception
                 'report error
