@@ -1227,8 +1227,8 @@ Public Class DbConnect
                     ' means straight segments, and 2 or 3 produce no geometry and no message.
                     Select Case Decimal.ToInt32(tElemArr(2))
                         Case 1 'is 'Line String' or 'Point cluster'
-                            ' is2D is passed as True, so ordinates are always read in pairs here.
-                            Dim tPntArr As List(Of TORTERIOGisGeom.GisPoint) = SDOtoTORTERIOPoints(SdoObject, tElemArr, True)
+                            ' Ordinates are read in pairs, or in triplets for a 3D line (first digit 3).
+                            Dim tPntArr As List(Of TORTERIOGisGeom.GisPoint) = SDOtoTORTERIOPoints(SdoObject, tElemArr, Left(tGtype, 1) <> "3")
                             If tPntArr IsNot Nothing Then
                                 Dim tPolyLines As New List(Of TORTERIOGisGeom.GisPolylineItem)
                                 tPolyLines.Add(New TORTERIOGisGeom.GisPolylineItem(tPntArr))
@@ -1373,17 +1373,22 @@ Public Class DbConnect
                         Call TORTERIOTools.TORTERIOMessaging.MessageAdd2(strMsg:="Invalid Geometrytype: unknown Gtype: " & tIntrpretation, msgType:=TORTERIOTools.TORTERIOMessaging.MsgTypes.Err)
                 End Select
             Case 1003, 2003 'exterior polygon ring or interior polygon ring
+                ' A ring's ordinates start at its 1-based offset and end before the next
+                ' element's offset, or at the last ordinate when no element follows.
+                Dim tCoordFirst As Integer = tEtype - 1
+                Dim tCoordLast As Integer = tCoordArr.GetUpperBound(0)
+                If tElemArr.GetLength(0) > 3 Then tCoordLast = Decimal.ToInt32(tElemArr(3)) - 2
                 Select Case tNmbrElms
                     Case 1 'is 'Line String' or 'Point cluster'
                         Dim tPntArr As New List(Of TORTERIOGisGeom.GisPoint)
                         If is2D Then '2D
-                            For tCoordIdx = tCoordArr.GetLowerBound(0) To tCoordArr.GetUpperBound(0) Step 2
+                            For tCoordIdx = tCoordFirst To tCoordLast Step 2
                                 Dim pt As New TORTERIOGisGeom.GisPoint(Convert.ToDouble(tCoordArr(tCoordIdx)), Convert.ToDouble(tCoordArr(tCoordIdx + 1)))
                                 tPntArr.Add(pt)
 
                             Next
                         Else '3D
-                            For tCoordIdx = tCoordArr.GetLowerBound(0) To tCoordArr.GetUpperBound(0) Step 3
+                            For tCoordIdx = tCoordFirst To tCoordLast Step 3
                                 Dim pt As New TORTERIOGisGeom.GisPoint(Convert.ToDouble(tCoordArr(tCoordIdx)), Convert.ToDouble(tCoordArr(tCoordIdx + 1)), Convert.ToDouble(tCoordArr(tCoordIdx + 2)))
                                 tPntArr.Add(pt)
                             Next
@@ -1402,13 +1407,13 @@ Public Class DbConnect
                     Case 2 'is either arc or spline
                         Dim tPntArr As New List(Of TORTERIOGisGeom.GisPoint)
                         If is2D Then '2D
-                            For tCoordIdx = tCoordArr.GetLowerBound(0) To tCoordArr.GetUpperBound(0) Step 2
+                            For tCoordIdx = tCoordFirst To tCoordLast Step 2
                                 Dim pt As New TORTERIOGisGeom.GisPoint(Convert.ToDouble(tCoordArr(tCoordIdx)), Convert.ToDouble(tCoordArr(tCoordIdx + 1)))
                                 tPntArr.Add(pt)
 
                             Next
                         Else '3D
-                            For tCoordIdx = tCoordArr.GetLowerBound(0) To tCoordArr.GetUpperBound(0) Step 3
+                            For tCoordIdx = tCoordFirst To tCoordLast Step 3
                                 Dim pt As New TORTERIOGisGeom.GisPoint(Convert.ToDouble(tCoordArr(tCoordIdx)), Convert.ToDouble(tCoordArr(tCoordIdx + 1)), Convert.ToDouble(tCoordArr(tCoordIdx + 2)))
                                 tPntArr.Add(pt)
                             Next
