@@ -286,55 +286,58 @@ Public Class DbConnect
 
                     Dim fileStream As New System.IO.FileStream(tImportFile, IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite)
                     Dim tSTM As New System.IO.StreamReader(fileStream)
-                    tSTM.BaseStream.Seek(0, IO.SeekOrigin.Begin)
+                    Try
+                        tSTM.BaseStream.Seek(0, IO.SeekOrigin.Begin)
 
-                    Dim tRecCount As Integer = 0
-                    Dim tErrCount As Integer = 0
-                    Do While tSTM.Peek() > -1
-                        tRecCount += 1
+                        Dim tRecCount As Integer = 0
+                        Dim tErrCount As Integer = 0
+                        Do While tSTM.Peek() > -1
+                            tRecCount += 1
 
-                        'every 500 command commit
-                        If (tRecCount Mod 500) = 0 Then
-                            Dim tComm As Oracle.DataAccess.Client.OracleCommand = tDbConn.pOraConn.CreateCommand
-                            tComm.CommandText = "commit"
-                            tComm.ExecuteNonQuery()
-                        End If
-
-                        'read next line
-                        Dim tCurLine As String = tSTM.ReadLine()
-
-                        ' Each INSERT must fit on one line and end in exactly one ';', since the
-                        ' last character is cut off below. Every "VALIS." in the line, including
-                        ' inside values, becomes "C##VALIS.".
-                        If tCurLine.ToUpper.StartsWith("INSERT") Then
-                            'change SchemaName in insert-sql-command
-                            tCurLine = tCurLine.Replace("VALIS.", "C##VALIS.")
-                            'remove last character (";")
-                            tCurLine = tCurLine.Substring(0, tCurLine.Length - 1)
-
-
-                            'execute insert-statement
-                            Dim tComm As Oracle.DataAccess.Client.OracleCommand = tDbConn.pOraConn.CreateCommand
-                            tComm.CommandText = tCurLine
-                            Try
+                            'every 500 command commit
+                            If (tRecCount Mod 500) = 0 Then
+                                Dim tComm As Oracle.DataAccess.Client.OracleCommand = tDbConn.pOraConn.CreateCommand
+                                tComm.CommandText = "commit"
                                 tComm.ExecuteNonQuery()
-                            Catch ex As Exception
-                                ' A failing insert is only counted, and the loop goes on with the
-                                ' next line.
-                                tErrCount += 1
-                            End Try
+                            End If
+
+                            'read next line
+                            Dim tCurLine As String = tSTM.ReadLine()
+
+                            ' Each INSERT must fit on one line and end in exactly one ';', since the
+                            ' last character is cut off below. Every "VALIS." in the line, including
+                            ' inside values, becomes "C##VALIS.".
+                            If tCurLine.ToUpper.StartsWith("INSERT") Then
+                                'change SchemaName in insert-sql-command
+                                tCurLine = tCurLine.Replace("VALIS.", "C##VALIS.")
+                                'remove last character (";")
+                                tCurLine = tCurLine.Substring(0, tCurLine.Length - 1)
 
 
-                        End If
+                                'execute insert-statement
+                                Dim tComm As Oracle.DataAccess.Client.OracleCommand = tDbConn.pOraConn.CreateCommand
+                                tComm.CommandText = tCurLine
+                                Try
+                                    tComm.ExecuteNonQuery()
+                                Catch ex As Exception
+                                    ' A failing insert is only counted, and the loop goes on with the
+                                    ' next line.
+                                    tErrCount += 1
+                                End Try
 
 
-                    Loop
+                            End If
 
-                    Debug.Print("ErrCount: " & tErrCount.ToString & " in file: " & tImportFile)
 
-                    tSTM.Close()
-                    fileStream.Close()
-                    fileStream.Dispose()
+                        Loop
+
+                        Debug.Print("ErrCount: " & tErrCount.ToString & " in file: " & tImportFile)
+                    Finally
+                        ' The file is closed also when a commit or a read throws.
+                        tSTM.Close()
+                        fileStream.Close()
+                        fileStream.Dispose()
+                    End Try
 
                 Next
                 Debug.Print("X")
