@@ -101,6 +101,13 @@ Public Class DrawTests
                  Assert.False(paperVP.IsLayerFrozenInViewport(Layer("VALIS_Flaeche").ObjectId))
                  Assert.True(dataVP.IsLayerFrozenInViewport(Layer("VALIS_GisBaseGeom_V_1_PUNKT_").ObjectId))
                  Assert.True(paperVP.IsLayerFrozenInViewport(Layer("VALIS_GisBaseGeom_V_1_PUNKT_").ObjectId))
+
+                 ' Talstrasse's line has one height between two points without (-999): those lie at 0.
+                 uc.COMB_01_DbSelect.SelectedIndex = 1
+                 uc.TS01_CMD_QueryFromDB.PerformClick()
+                 Dim talLines = DrawnEntities.Select(Function(d) d.Ent).OfType(Of Polyline3d).Where(Function(p) p.GeometricExtents.MinPoint.X = 5000).ToList
+                 Assert.NotEmpty(talLines)
+                 Assert.All(talLines, Sub(p) Assert.Equal({0.0, 250.3}, {p.GeometricExtents.MinPoint.Z, p.GeometricExtents.MaxPoint.Z}))
                  ClosePalette(uc)
              End Sub)
     End Sub

@@ -1338,8 +1338,10 @@ Partial Public Class DwgConnect
                     'PUNKT_ID, X, Y, Z
                     Dim ValZ As Double = Val(ValisPntRow.Item("Z")) 'Valis code for "not a number" = -999.0#
                     ' Both -999 and 0 count as flat. A single point with any other Z makes the
-                    ' whole line a Polyline3d; otherwise a 2D polyline is built and Z is dropped.
+                    ' whole line a Polyline3d, where a -999 point lies at 0; otherwise a 2D
+                    ' polyline is built and Z is dropped.
                     If ValZ <> -999 AndAlso ValZ <> 0.0# Then LineHasZ = True
+                    If ValZ = -999 Then ValZ = 0.0#
                     'Collection unbedingt notwendig weil evtl. kein gültiger punkt vorhanden ist oder aber linie geschlossen ist (letzter Punkt=Erster punkt) und Z-Wert nicht von allen sonst übereinstimmt
                     pColl3d3d.Add(New Autodesk.AutoCAD.Geometry.Point3d(Val(ValisPntRow.Item("X")), Val(ValisPntRow.Item("Y")), ValZ))
                 Next
