@@ -57,6 +57,9 @@ Public Class PaletteTests
                  uc.TXT_01_DbSelect_Filter.Text = "hafen*"
                  uc.CMD_01_DbSelect_Refresh.PerformClick()
                  Assert.Empty(Projects(uc))
+                 uc.TXT_01_DbSelect_Filter.Text = "[2"
+                 uc.CMD_01_DbSelect_Refresh.PerformClick()
+                 Assert.Equal({"Talstrasse [2]"}, Projects(uc))
                  ClosePalette(uc)
              End Sub)
     End Sub

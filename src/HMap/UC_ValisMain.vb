@@ -138,9 +138,9 @@ Public Class UC_ValisMain
             Dim FilterStr As String = TXT_01_DbSelect_Filter.Text.ToUpper
             Dim FilterStrExists As Boolean = Not String.IsNullOrWhiteSpace(FilterStr)
             ' The filter is matched with Like against the uppercased "NAME [ID]" text. Without *
-            ' or ?, it is wrapped for a substring match, so "abc" becomes "*ABC*". Characters such
-            ' as [ and # keep their Like pattern meaning.
-            If FilterStrExists AndAlso (Not FilterStr.Contains("*") AndAlso Not FilterStr.Contains("?")) Then FilterStr = "*" & FilterStr & "*"
+            ' or ?, it is wrapped for a substring match with [ taken literally, so "abc" becomes
+            ' "*ABC*" and "[2" becomes "*[[]2*". A # keeps its Like pattern meaning.
+            If FilterStrExists AndAlso (Not FilterStr.Contains("*") AndAlso Not FilterStr.Contains("?")) Then FilterStr = "*" & FilterStr.Replace("[", "[[]") & "*"
 
             Dim dbc As New DbConnect
             Dim dt As DataTable = DbConnect.getData(My.Settings.SQL_DbTablesQueryUser, False, False, "V_DATENBANK_TEMP")
