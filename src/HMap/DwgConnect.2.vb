@@ -106,12 +106,13 @@ Partial Public Class DwgConnect
                                 'really draw selected ids only (numeric ids only)
                                 Dim SafeIDs As New List(Of String)
                                 ' Only parts that parse as Long reach the SQL text. Empty or
-                                ' non-numeric parts are dropped without a message.
+                                ' non-numeric parts are dropped without a message; with none
+                                ' left the list is NULL, which selects no row.
                                 For Each IdPart As String In IDsStr.Split(","c)
                                     Dim IdVal As Long
                                     If Long.TryParse(IdPart.Trim, IdVal) Then SafeIDs.Add(IdVal.ToString)
                                 Next
-                                sqlSel = sqlSel & " WHERE (<TABLENAME>.ID in (" & String.Join(",", SafeIDs) & "))"
+                                sqlSel = sqlSel & " WHERE (<TABLENAME>.ID in (" & If(SafeIDs.Count = 0, "NULL", String.Join(",", SafeIDs)) & "))"
 
                             End If
                             ' <TABLENAME> is replaced after the WHERE clause is appended, so the

@@ -334,10 +334,11 @@ Partial Public Class DwgConnect
                     TORTERIOTools.TORTERIOMessaging.MessageAdd2("Valis value for PLAN has invalid value '" & ValisValue_PLAN.ToString & "'", Nothing, TORTERIOTools.TORTERIOMessaging.MsgTypes.Err, False, Nothing)
             End Select
 
-            ' This is an exact type match. Solid fills are sent to the bottom of the draw order of
-            ' the block they were added to, so lines and symbols stay visible on top. The pattern
-            ' name is compared after upper-casing and removing "*" and "_", so "_Solid" matches.
-            If Ent.GetType.Equals(GetType(Autodesk.AutoCAD.DatabaseServices.Hatch)) = True Then
+            ' This is an exact type match. Solid fills that were appended are sent to the bottom of
+            ' the draw order of the block they were added to, so lines and symbols stay visible on
+            ' top. The pattern name is compared after upper-casing and removing "*" and "_", so
+            ' "_Solid" matches.
+            If AdSK_ENT_ID.IsValid AndAlso Ent.GetType.Equals(GetType(Autodesk.AutoCAD.DatabaseServices.Hatch)) = True Then
                 Dim myHatch As Autodesk.AutoCAD.DatabaseServices.Hatch = DirectCast(Ent, Autodesk.AutoCAD.DatabaseServices.Hatch)
                 If myHatch.PatternName.ToUpper.Replace("*", "").Replace("_", "") = "SOLID" Then
                     Dim DO_Hatch As Autodesk.AutoCAD.DatabaseServices.DrawOrderTable = TrAct.GetObject(ModSP_DestOverride.DrawOrderTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
@@ -1383,6 +1384,8 @@ Partial Public Class DwgConnect
 
                 'Set GeomExtends
                 Me.pGeomExtents = BaseEnt.GeometricExtents
+                'an entity that addEntity did not append belongs to no drawing
+                If Ret.IsNull Then BaseEnt.Dispose()
 
             Else
                 TORTERIOTools.TORTERIOMessaging.MessageAdd2("Invalid Segment-Points (none or at least less than 2)", Nothing, TORTERIOTools.TORTERIOMessaging.MsgTypes.Err, False, Nothing)
@@ -1526,6 +1529,7 @@ Partial Public Class DwgConnect
                         ValisPLAN = CInt(RowGraphic.Item("PLAN"))
                     End If
                     Ret = Layout.addEntity(TrAct, myHatch, ModSP, ValisPLAN)
+                    If Ret.IsNull Then myHatch.Dispose()
 
                 Else
                     TORTERIOTools.TORTERIOMessaging.MessageAdd2("Error creating base geometry (polygon/hatch had less than 3 points)", Nothing, TORTERIOTools.TORTERIOMessaging.MsgTypes.Err, False, Nothing)

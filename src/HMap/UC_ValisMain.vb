@@ -317,12 +317,14 @@ Public Class UC_ValisMain
         Dim eventsEnabledOld As Boolean = Me.HMapEventsEnabled
         Me.HMapEventsEnabled = False
 
-        ' Every child of every root node is collected. The Checked state is not read.
+        ' Every child of every root node is collected, but for the "<no valid ...>" placeholders.
+        ' The Checked state is not read.
         If TREE_02_ObjectTypes.Nodes.Count > 0 Then
             Try
                 Dim TableNames As New List(Of String)
                 For Each NodeTypes As TreeNode In TREE_02_ObjectTypes.Nodes
                     For Each NodeDetails As TreeNode In NodeTypes.Nodes
+                        If NodeDetails.Text.StartsWith("<") Then Continue For
                         ' Füge im Cache zum Table(mit Versionsnummer Prefix) hinzu .. wenn noch nicht vorhanden
                         If Not TableNames.Contains(Me.getVersionPrefix & NodeDetails.Text) Then TableNames.Add(Me.getVersionPrefix & NodeDetails.Text)
                     Next
