@@ -1,3 +1,4 @@
+#If TEIGHA Then
 Imports TORTERIO.Oracle
 
 Namespace HMap
@@ -115,3 +116,4 @@ Partial Public Class HMapValis
 
 End Class
 End Namespace
+#End If

@@ -1,3 +1,4 @@
+#If Not TEIGHA Then
 Imports TORTERIO.TORTERIOTools.TORTERIODatum
 Imports TORTERIO.TORTERIOTools.TORTERIOFirebird
 Imports TORTERIO.TORTERIOTools.TORTERIOIni
@@ -82,3 +83,4 @@ Partial Public Class HMapValis
 
 End Class
 End Namespace
+#End If
