@@ -361,7 +361,6 @@ Public Class DbConnect
 
     'Shared Functions for connection and getting Data and tables
     ''' <summary>
-    ''' MS600 LT01 Referenz
     ''' Function for opening and returning a DataTable out of an Oracle tableName
     ''' </summary>
     ''' <param name="TablePrefix"></param>
@@ -559,7 +558,6 @@ Public Class DbConnect
 
 
     ''' <summary>
-    ''' MS600 LT01 Referenz
     ''' Function returning a Row of a Points-table by given ID
     ''' </summary>
     ''' <param name="PntID"></param>
@@ -587,7 +585,6 @@ Public Class DbConnect
     End Function
 
     ''' <summary>
-    ''' MS600 LT01 Referenz
     ''' Function returning a Rows of a Points-table by given IDs
     ''' </summary>
     ''' <param name="PntIDs"></param>
@@ -634,7 +631,6 @@ Public Class DbConnect
     End Function
 
     ''' <summary>
-    ''' MS600 LT01 Referenz
     ''' Function returning a Row of a Symbol-table by given ID
     ''' </summary>
     ''' <param name="SymbID"></param>
@@ -662,7 +658,6 @@ Public Class DbConnect
     End Function
 
     ''' <summary>
-    ''' MS600 LT01 Referenz
     ''' Function returning a Row of a Segment-table by given ID
     ''' </summary>
     ''' <param name="LineID"></param>
@@ -690,7 +685,6 @@ Public Class DbConnect
     End Function
 
     ''' <summary>
-    ''' MS600 LT01 Referenz
     ''' Function returning Rows of a Segment-table by given IDs and TableName
     ''' </summary>
     ''' <param name="LineIDs"></param>
@@ -704,7 +698,6 @@ Public Class DbConnect
     End Function
 
     ''' <summary>
-    ''' MS600 LT01 Referenz
     ''' Function returning Rows of a Segment-table by given IDs and TableName
     ''' </summary>
     ''' <param name="LineIDsStr"></param>
@@ -744,7 +737,6 @@ Public Class DbConnect
 
 
     ''' <summary>
-    ''' MS600 LT01 Referenz
     ''' Function returning Rows of a FLaeche-table by given IDs and TableName
     ''' </summary>
     ''' <param name="LineIDsStr"></param>
@@ -785,7 +777,6 @@ Public Class DbConnect
     End Function
 
     ''' <summary>
-    ''' MS600 LT01 Referenz
     ''' Function returning a Row of a Beschriftung-table by given ID
     ''' </summary>
     ''' <param name="BeschID"></param>
@@ -813,7 +804,6 @@ Public Class DbConnect
     End Function
 
     ''' <summary>
-    ''' MS600 LT01 Referenz
     ''' Functions returns the same DataRow as given, but in a sorted order accoring to a sorted array like "4", "8", "6", "2"
     ''' </summary>
     ''' <param name="SourceRows"></param>
@@ -866,7 +856,6 @@ Public Class DbConnect
     End Function
 
     ''' <summary>
-    ''' MS600 LT01 Referenz
     ''' Function returning the Tableprefix of a given DataRow
     ''' </summary>
     ''' <param name="Row"></param>
@@ -879,7 +868,6 @@ Public Class DbConnect
     End Function
 
     ''' <summary>
-    ''' MS600 LT01 Referenz
     ''' Function returning the Tableprefix of a given DataTable
     ''' </summary>
     ''' <param name="TB"></param>
