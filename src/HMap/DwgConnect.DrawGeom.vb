@@ -122,7 +122,6 @@ Partial Public Class DwgConnect
 
                             Dim RowTable As DataTable = DbConnect.getData(sqlSel, False, True, TableName)
                             If RowTable IsNot Nothing AndAlso RowTable.Rows.Count > 0 Then
-                                Dim CntRowTable As Integer = 1
                                 Dim CntGeomAll_table As Integer = 0
                                 Dim CntGeomDispRep_table As Integer = 0
                                 For Each RowData As DataRow In RowTable.Rows
@@ -150,7 +149,6 @@ Partial Public Class DwgConnect
                                                 Next
                                             End If
                                         End If
-                                        CntRowTable += 1
                                         RowDoneLst.Add(key)
 
                                     Else

@@ -228,13 +228,10 @@ Partial Public Class DwgConnect
                 Me.pPlaInfo = PlaInfo
 
                 'Create Layout
-                Dim LayoutNam As String = ProjectName
-                Dim PlotDev As String = ""
-                Dim PlotDev_Medianame As String = ""
-                PlotDev = "DWG to PDF.pc3"
-                PlotDev_Medianame = "ISO full bleed A0 (841.00 x 1189.00 mm)"
+                Dim PlotDev As String = "DWG to PDF.pc3"
+                Dim PlotDev_Medianame As String = "ISO full bleed A0 (841.00 x 1189.00 mm)"
 
-                Dim LayoutNewID As Autodesk.AutoCAD.DatabaseServices.ObjectId = TORTERIOAcadConn.TORTERIOAcLayout.createLayout(AcadDocDB, LayoutNam, PlotDev, PlotDev_Medianame, False, True)
+                Dim LayoutNewID As Autodesk.AutoCAD.DatabaseServices.ObjectId = TORTERIOAcadConn.TORTERIOAcLayout.createLayout(AcadDocDB, ProjectName, PlotDev, PlotDev_Medianame, False, True)
                 If LayoutNewID.IsValid Then
                     Dim LayoutR As Autodesk.AutoCAD.DatabaseServices.Layout = TrAct.GetObject(LayoutNewID, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
                     Autodesk.AutoCAD.DatabaseServices.LayoutManager.Current.CurrentLayout = LayoutR.LayoutName
@@ -264,7 +261,6 @@ Partial Public Class DwgConnect
 
                     'Create DataBorder
                     pPlaInfoView_DataBorder = PlaInfo.pViewItems.Item(1)
-                    Dim VPONewID As Autodesk.AutoCAD.DatabaseServices.ObjectId = Autodesk.AutoCAD.DatabaseServices.ObjectId.Null 'NOTE: This variable stays UNUSED
                     If pPlaInfoView_DataBorder.pAusschnittName = "Daten" Then
                         Dim InsPnt As New Autodesk.AutoCAD.Geometry.Point3d(0.0#, 0.0#, 0.0#)
                         pDataBorderVPOObjID = pPlaInfoView_DataBorder.createCadEntity(TrAct, LayoutBL, InsPnt, True)
@@ -1300,9 +1296,6 @@ Partial Public Class DwgConnect
             If Index = -1 Then
                 RowGraphic = RowData
             Else
-                Dim TabPre As String = DbConnect.getTablePrefix(RowData)
-                Dim Segm_ID As String = RowData.Item("SEGMENT_ID").ToString
-                Dim Segm_IDs() As String = Segm_ID.Split(","c)
                 RowGraphic = SegmentRows(Index)
             End If
 
@@ -1450,13 +1443,6 @@ Partial Public Class DwgConnect
             Dim RowGraphic As DataRow = Nothing
             If Index = -1 Then
                 RowGraphic = RowData
-            Else
-                Dim TabPre As String = DbConnect.getTablePrefix(RowData)
-
-                'FLÄCHE
-                Dim Verb_ID As String = RowData.Item("VERB_ID").ToString
-                Dim Verb_IDs() As String = Verb_ID.Split(","c)
-
             End If
             Dim BaseEnt As Autodesk.AutoCAD.DatabaseServices.ObjectId = Me.createGisBaseEnt(AcadDocDB, TrAct, ModSp, Layout, RowData, RowGraphic)
             If BaseEnt.IsValid = True Then
@@ -1485,7 +1471,6 @@ Partial Public Class DwgConnect
             Try
                 'FLÄCHE
                 Dim Verb_ID As String = RowGraphic.Item("VERB_ID").ToString
-                Dim Verb_IDs() As String = Verb_ID.Split(","c)
                 Dim SegmentRows() As DataRow = DbConnect.getSegments(Verb_ID, TabPre)
 
                 Dim myHatchVertexColl As Autodesk.AutoCAD.Geometry.Point2dCollection = Me.getVertexCollectionFromVerbindung(SegmentRows, TabPre)

@@ -142,7 +142,6 @@ Public Class UC_ValisMain
             ' "*ABC*" and "[2" becomes "*[[]2*". A # keeps its Like pattern meaning.
             If FilterStrExists AndAlso (Not FilterStr.Contains("*") AndAlso Not FilterStr.Contains("?")) Then FilterStr = "*" & FilterStr.Replace("[", "[[]") & "*"
 
-            Dim dbc As New DbConnect
             Dim dt As DataTable = DbConnect.getData(My.Settings.SQL_DbTablesQueryUser, False, False, "V_DATENBANK_TEMP")
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 ' Defaults to the first item when the last saved ID is not among the filtered
@@ -290,7 +289,7 @@ Public Class UC_ValisMain
                         ' 5-character prefix "V_42_" becomes "ROAD". With an empty prefix the full
                         ' table name is kept.
                         Dim tableName As String = Mid(dr("TABLE_NAME").ToString, tableNamePrefixVers.Length + 1)
-                        Dim nodePlotViewTable As TreeNode = mainnodeGrphTypes.Nodes.Add(tableName)
+                        mainnodeGrphTypes.Nodes.Add(tableName)
                     Next
                 Else
                     Dim nodeEmpty As TreeNode = mainnodeGrphTypes.Nodes.Add("<no valid GraphicTables found>")
@@ -537,7 +536,6 @@ Public Class UC_ValisMain
         End If
 
         sqlstat.Dispose()
-        sqlstat = Nothing
 
         Return newSqlStatment
     End Function

@@ -643,7 +643,6 @@ Public Class DbConnect
         Dim FoundSymbol As DataRow = Nothing
 
         'get data
-        Dim tTableName = getSymbolTableName(TablePrefix)
         Dim tSymbolTable As DataTable = getTableCached_SYMBOL(TablePrefix)
 
         If tSymbolTable IsNot Nothing Then
@@ -670,7 +669,6 @@ Public Class DbConnect
         Dim FoundSegment As DataRow = Nothing
 
         'get data
-        Dim tTableName = getGraphicTableName(TablePrefix)
         Dim tSegmentTable As DataTable = getTableCached_GRAPHIC(TablePrefix)
 
         If tSegmentTable IsNot Nothing Then
@@ -789,7 +787,6 @@ Public Class DbConnect
         Dim FoundBeschriftung As DataRow = Nothing
 
         'get data
-        Dim tTableName = getBeschriftungTableName(TablePrefix)
         Dim tBeschriftungTable As DataTable = getTableCached_BESCHRIFTUNG(TablePrefix)
 
         If tBeschriftungTable IsNot Nothing Then
@@ -1145,9 +1142,6 @@ Public Class DbConnect
             DestDGV.Rows.Clear()
             DestDGV.Columns.Clear()
 
-            Dim tIDBAdapter As System.Data.IDbDataAdapter = Nothing
-            Dim tIDBDataReader As System.Data.IDataReader = Nothing
-
             'fill data
             Dim tDataTab As DataTable = getData(SqlStr, EvalSpatialGeom:=False, convertVARRAY:=True, ReturnTableName:=ReturnTableName)
 
@@ -1247,7 +1241,6 @@ Public Class DbConnect
                                 ' triplets it handled. The loop ends only when that call leaves
                                 ' the array empty, so every branch taken there has to shorten it.
                                 Dim EType As Integer = Decimal.ToInt32(tElemArr(1))
-                                Dim tEmementNumber As Integer = Decimal.ToInt32(tElemArr(2))
 
                                 'Now ist is exactly one polygon
                                 Dim tPntArr As List(Of TORTERIOGisGeom.GisPoint) = SDOtoTORTERIOPoints(SdoObject, tElemArr, True)
