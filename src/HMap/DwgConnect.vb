@@ -560,8 +560,8 @@ Partial Public Class DwgConnect
                     ' later readers can refer back to it.
                     Dim XRecBuf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
                     XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, "ValisGisBaseGraphic"))
-                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, CStr(rowGraphic.Table.TableName)))
-                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, CStr(rowGraphic.Item("ID").ToString)))
+                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, rowGraphic.Table.TableName))
+                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, rowGraphic.Item("ID").ToString))
                     XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1005, pGeomObjID.Handle))
                     XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, "----------"))
                     If addEEDfromROW(XRecBuf, rowGraphic) Then
@@ -585,8 +585,8 @@ Partial Public Class DwgConnect
                 If rowData IsNot Nothing Then
                     Dim XRecBuf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
                     XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, "ValisGisBaseData"))
-                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, CStr(rowData.Table.TableName)))
-                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, CStr(rowData.Item("ID").ToString)))
+                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, rowData.Table.TableName))
+                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, rowData.Item("ID").ToString))
                     XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, "----------"))
                     If addEEDfromROW(XRecBuf, rowData) Then
                         Dim GeomObj As Autodesk.AutoCAD.DatabaseServices.DBObject = TrAct.GetObject(pGeomObjID, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
@@ -625,8 +625,8 @@ Partial Public Class DwgConnect
                 If myRowGraphic IsNot Nothing Then
                     Dim XRecBuf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
                     XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, "ValisGisBaseGraphic"))
-                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, CStr(myRowGraphic.Table.TableName)))
-                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, CStr(myRowGraphic.Item("ID").ToString)))
+                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, myRowGraphic.Table.TableName))
+                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, myRowGraphic.Item("ID").ToString))
                     XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1005, pGeomObjID.Handle))
                     XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, "----------"))
                     If addEEDfromROW(XRecBuf, myRowGraphic) Then
@@ -646,8 +646,8 @@ Partial Public Class DwgConnect
                 If myRowData IsNot Nothing Then
                     Dim XRecBuf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
                     XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, "ValisGisBaseData"))
-                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, CStr(myRowData.Table.TableName)))
-                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, CStr(myRowData.Item("ID").ToString)))
+                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, myRowData.Table.TableName))
+                    XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, myRowData.Item("ID").ToString))
                     XRecBuf.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, "----------"))
                     If Me.addEEDfromROW(XRecBuf, myRowData) Then
                         DispRepEnt.XData = XRecBuf
@@ -796,7 +796,7 @@ Partial Public Class DwgConnect
             ElseIf RowGraphic IsNot Nothing AndAlso RowGraphic.Table.Columns.Contains("LAYER") = True Then
                 ValisLayerNumber = CType(RowGraphic.Item("LAYER"), Integer)
             End If
-            Return DwgConnect.createLayer(AcadDocDB, TrAct, AppConstants.convertToValidName("VALIS_GisBaseGeom" & AppendLayerName & ""), 8, False, ValisLayerNumber)
+            Return DwgConnect.createLayer(AcadDocDB, TrAct, AppConstants.convertToValidName("VALIS_GisBaseGeom" & AppendLayerName), AppConstants.ValisGisBase_LayerColorIndex, False, ValisLayerNumber)
         End Function
 
         ''' <summary>

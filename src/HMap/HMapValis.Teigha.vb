@@ -49,9 +49,9 @@ Partial Public Class HMapValis
                                 Case 10
                                     ValType = GetType(DateTime)
                                 Case 11
-                                    TORTERIOTools.TORTERIOMessaging.MessageAdd2("Table..OBJEKTTYPFELD/TYP.." & DataRow("TYP").ToString & " not implemented yet.", Nothing, CType(255, TORTERIOTools.TORTERIOMessaging.MsgTypes), False, Nothing)
+                                    TORTERIOTools.TORTERIOMessaging.MessageAdd2("Table..OBJEKTTYPFELD/TYP.." & DataRow("TYP").ToString & " not implemented yet.", Nothing, TORTERIOTools.TORTERIOMessaging.MsgTypes.All, False, Nothing)
                                 Case Else
-                                    TORTERIOTools.TORTERIOMessaging.MessageAdd2("Table..OBJEKTTYPFELD/TYP.." & DataRow("TYP").ToString & " not implemented yet.", Nothing, CType(255, TORTERIOTools.TORTERIOMessaging.MsgTypes), False, Nothing)
+                                    TORTERIOTools.TORTERIOMessaging.MessageAdd2("Table..OBJEKTTYPFELD/TYP.." & DataRow("TYP").ToString & " not implemented yet.", Nothing, TORTERIOTools.TORTERIOMessaging.MsgTypes.All, False, Nothing)
                             End Select
 
                             'Be prepared, that the Format-Element contains more Stuff than just 

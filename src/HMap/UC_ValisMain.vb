@@ -379,7 +379,7 @@ Public Class UC_ValisMain
     Private Function getProjName() As String
         Dim projName As String = ""
         ' "Plan A [42]" gives "Plan A". Without "[" the result is empty.
-        If COMB_01_DbSelect.Text.Contains("[") Then projName = CStr(COMB_01_DbSelect.Text.Split("[".ToCharArray)(0)).Trim
+        If COMB_01_DbSelect.Text.Contains("[") Then projName = COMB_01_DbSelect.Text.Split("[".ToCharArray)(0).Trim
         Return projName
     End Function
 
