@@ -1300,20 +1300,20 @@ Public Class DbConnect
 
         SDOtoTORTERIOPoints = New List(Of TORTERIOGisGeom.GisPoint)
 
-        ' tEtype holds triplet value 0, the starting offset. tIntrpretation holds value 1, the
-        ' element type: 2 for a line, 1003/2003 for a ring, 1005 for a compound ring. tNmbrElms
-        ' holds value 2, the interpretation or, for 1005, the sub-element count.
-        Dim tEtype As Integer = Decimal.ToInt32(tElemArr(0))
-        Dim tIntrpretation As Integer = Decimal.ToInt32(tElemArr(1))
-        Dim tNmbrElms As Integer = Decimal.ToInt32(tElemArr(2))
+        ' The leading triplet holds the starting offset, the element type (2 for a line, 1003/2003
+        ' for a ring, 1005 for a compound ring) and the interpretation, which for 1005 is the
+        ' sub-element count.
+        Dim tOffset As Integer = Decimal.ToInt32(tElemArr(0))
+        Dim tEtype As Integer = Decimal.ToInt32(tElemArr(1))
+        Dim tInterpretation As Integer = Decimal.ToInt32(tElemArr(2))
 
         'get all coordinates
         Dim tCoordArr As Decimal() = SdoObject.OrdinatesArray
         Dim tCoordIdx As Integer = 0
 
-        Select Case tIntrpretation
+        Select Case tEtype
             Case 2 'is 'Line String' or 'Point cluster'
-                Select Case tNmbrElms
+                Select Case tInterpretation
                     Case 1 ' this is just a point-cluster or a single line-string
                         Dim tPntArr As New List(Of TORTERIOGisGeom.GisPoint)
                         If is2D Then '2D
@@ -1354,15 +1354,15 @@ Public Class DbConnect
                     Case 3 'spline
                         Call TORTERIOTools.TORTERIOMessaging.MessageAdd2(strMsg:="Not supported Geometrytype (yet): 'SPLINE'", msgType:=TORTERIOTools.TORTERIOMessaging.MsgTypes.Err)
                     Case Else
-                        Call TORTERIOTools.TORTERIOMessaging.MessageAdd2(strMsg:="Invalid Geometrytype: unknown Gtype: " & tIntrpretation, msgType:=TORTERIOTools.TORTERIOMessaging.MsgTypes.Err)
+                        Call TORTERIOTools.TORTERIOMessaging.MessageAdd2(strMsg:="Invalid Geometrytype: unknown Gtype: " & tEtype, msgType:=TORTERIOTools.TORTERIOMessaging.MsgTypes.Err)
                 End Select
             Case 1003, 2003 'exterior polygon ring or interior polygon ring
                 ' A ring's ordinates start at its 1-based offset and end before the next
                 ' element's offset, or at the last ordinate when no element follows.
-                Dim tCoordFirst As Integer = tEtype - 1
+                Dim tCoordFirst As Integer = tOffset - 1
                 Dim tCoordLast As Integer = tCoordArr.GetUpperBound(0)
                 If tElemArr.GetLength(0) > 3 Then tCoordLast = Decimal.ToInt32(tElemArr(3)) - 2
-                Select Case tNmbrElms
+                Select Case tInterpretation
                     Case 1 'is 'Line String' or 'Point cluster'
                         Dim tPntArr As New List(Of TORTERIOGisGeom.GisPoint)
                         If is2D Then '2D
@@ -1425,15 +1425,15 @@ Public Class DbConnect
                 ' For 1005 the third header value counts the sub-elements. Each sub-element has
                 ' its own triplet after the header, so their offsets sit at index 3, 6, … up to
                 ' n*3.
-                Dim tOrientation As Integer = tNmbrElms
+                Dim tSubElmCount As Integer = tInterpretation
 
                 Dim tPntArr As New List(Of TORTERIOGisGeom.GisPoint)
-                For tArrIdx As Integer = 3 To tOrientation * 3 Step 3
+                For tArrIdx As Integer = 3 To tSubElmCount * 3 Step 3
 
                     ' SDO_ELEM_INFO offsets are 1-based, so subtracting 1 gives the OrdinatesArray
                     ' index, e.g. offset 5 gives index 4. For the final sub-element the end
                     ' defaults to the last ordinate index.
-                    Dim tCurPointEnd As Integer = Decimal.ToInt32(tElemArr(tArrIdx)) - 1
+                    Dim tCurPointStart As Integer = Decimal.ToInt32(tElemArr(tArrIdx)) - 1
                     Dim tCurPointNextStart As Integer = SdoObject.OrdinatesArray.GetUpperBound(0) 'default
 
                     If tArrIdx < tElemArr.GetUpperBound(0) - 3 Then
@@ -1441,13 +1441,13 @@ Public Class DbConnect
                     End If
 
                     If is2D Then '2D
-                        For tCoordIdx = tCurPointEnd To tCurPointNextStart Step 2
+                        For tCoordIdx = tCurPointStart To tCurPointNextStart Step 2
                             Dim pt As New TORTERIOGisGeom.GisPoint(Convert.ToDouble(tCoordArr(tCoordIdx)), Convert.ToDouble(tCoordArr(tCoordIdx + 1)))
                             tPntArr.Add(pt)
                         Next
 
                     Else '3D
-                        For tCoordIdx = tCurPointEnd To tCurPointNextStart Step 3
+                        For tCoordIdx = tCurPointStart To tCurPointNextStart Step 3
                             Dim pt As New TORTERIOGisGeom.GisPoint(Convert.ToDouble(tCoordArr(tCoordIdx)), Convert.ToDouble(tCoordArr(tCoordIdx + 1)), Convert.ToDouble(tCoordArr(tCoordIdx + 2)))
                             tPntArr.Add(pt)
                         Next
@@ -1463,7 +1463,7 @@ Public Class DbConnect
                 Dim tRestArr() As Decimal = {}
                 ' Removes the header plus one triplet per sub-element, e.g. with 2 sub-elements 3
                 ' + 2*3 = 9 values.
-                Dim tRestCnt As Integer = tElemArr.GetLength(0) - (3 + tOrientation * 3)
+                Dim tRestCnt As Integer = tElemArr.GetLength(0) - (3 + tSubElmCount * 3)
                 If tRestCnt > 0 Then
                     ReDim tRestArr(tRestCnt - 1)
                     Array.Copy(tElemArr, tElemArr.GetUpperBound(0) - tRestCnt + 1, tRestArr, 0, tRestCnt)
@@ -1472,7 +1472,7 @@ Public Class DbConnect
 
 
             Case Else
-                Throw New Exception("Elemtype not suppoerted yet: '" & tIntrpretation.ToString & "'")
+                Throw New Exception("Elemtype not suppoerted yet: '" & tEtype.ToString & "'")
 
         End Select
 
