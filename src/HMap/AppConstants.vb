@@ -82,7 +82,7 @@ Friend Module AppConstants
     ''' <summary>
     ''' VB "/" divides as floating point, so this is 0.75.
     ''' </summary>
-    Public Const ValidDispRep_TextWidthFactorDefault As Double = 3 / 4
+    Public Const ValisDispRep_TextWidthFactorDefault As Double = 3 / 4
 
     Public Const ValisView_EEDAppName As String = "ValisView"
     Public Const ValisView_LayerName As String = "ValisView"

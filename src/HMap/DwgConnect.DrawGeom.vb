@@ -8,14 +8,14 @@ Partial Public Class DwgConnect
         Dim Ret(1) As Integer
         Dim iMsgFirstID As Long = TORTERIOTools.TORTERIOMessaging.MessagesLastID(TORTERIOTools.TORTERIOMessaging.MsgTypes.Err)
         Dim AcadDoc As Autodesk.AutoCAD.ApplicationServices.Document = Nothing
-        Dim AcadDocLCked As Autodesk.AutoCAD.ApplicationServices.DocumentLock = Nothing
+        Dim AcadDocLocked As Autodesk.AutoCAD.ApplicationServices.DocumentLock = Nothing
         Try
             ' Writing to the drawing from outside a command needs a document lock, which Finally
             ' releases on every path.
             AcadDoc = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
             If AcadDoc.Database IsNot Nothing Then
                 'Lock part of the AutoCAD document
-                AcadDocLCked = AcadDoc.LockDocument()
+                AcadDocLocked = AcadDoc.LockDocument()
                 Dim iMsgFirst As Long = TORTERIOTools.TORTERIOMessaging.MessagesLastID(TORTERIOTools.TORTERIOMessaging.MsgTypes.Err)
                 ValisEnvironmentContent.initEnvironment(False, False, False)
                 If ShowErr AndAlso iMsgFirst < TORTERIOTools.TORTERIOMessaging.MessagesLastID(TORTERIOTools.TORTERIOMessaging.MsgTypes.Err) Then
@@ -36,9 +36,9 @@ Partial Public Class DwgConnect
         Catch ex As Exception
             TORTERIOTools.TORTERIOMessaging.MessageAdd2("Error accessing AutoCAD drawing document", ex, TORTERIOTools.TORTERIOMessaging.MsgTypes.Err, False, Nothing)
         Finally
-            If AcadDocLCked IsNot Nothing Then
-                AcadDocLCked.Dispose()
-                AcadDocLCked = Nothing
+            If AcadDocLocked IsNot Nothing Then
+                AcadDocLocked.Dispose()
+                AcadDocLocked = Nothing
             End If
             ' Sent on every path, including failure, so the user gets the command prompt back.
             TORTERIOAcadConn.TORTERIOAcConn.AcSendCommandPrompt()

@@ -419,7 +419,7 @@ Partial Public Class DwgConnect
             Next
 
             Dim LayIdCol_DispRep As New Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection
-            Dim pCntLayNoBaseNdx As Integer = 0
+            Dim CntLayNoBaseNdx As Integer = 0
             'Convert bit settings to layer numbers; layers with bit "0" are added to "LayIdCol_DispRep" --> frozen in the second view
             For Each LayvDefBitSet As Long In pPlaInfoView_DataBorder.pLayerSettings
                 ' Each entry covers 32 layer numbers. The binary string is reversed so that
@@ -430,14 +430,14 @@ Partial Public Class DwgConnect
                 Dim CntBit As Integer = 0
                 For Each myBit As Char In LayvDefBitSet_Str.ToCharArray
                     If myBit = "0" Then
-                        Dim CurValLayNr As Integer = pCntLayNoBaseNdx + CntBit
+                        Dim CurValLayNr As Integer = CntLayNoBaseNdx + CntBit
                         If LayTabAll.ContainsKey(CurValLayNr) Then
                             LayIdCol_DispRep.Add(LayTabAll.Item(CurValLayNr).ObjectId)
                         End If
                     End If
                     CntBit += 1
                 Next
-                pCntLayNoBaseNdx += 32
+                CntLayNoBaseNdx += 32
             Next
 
             ' If no GisBaseGeom layer exists, the whole viewport loop is skipped, and the
@@ -948,10 +948,10 @@ Partial Public Class DwgConnect
                             TORTERIOTools.TORTERIOMessaging.MessageAdd2("GeomType 'Bemassung' invalid or not supported yet", Nothing, TORTERIOTools.TORTERIOMessaging.MsgTypes.Err, False, Nothing)
 
                         Case geomValisType.Flaeche
-                            Dim VGisPoy As New vGisPolygon(AcadDocDB, TrAct, ModSP, Layout, RowData, -1, WrkEnttyp, geomRegenPass)
-                            If VGisPoy IsNot Nothing AndAlso VGisPoy.isValid = True Then
-                                CurGeom = VGisPoy
-                                Ret.Add(VGisPoy)
+                            Dim VGisPoly As New vGisPolygon(AcadDocDB, TrAct, ModSP, Layout, RowData, -1, WrkEnttyp, geomRegenPass)
+                            If VGisPoly IsNot Nothing AndAlso VGisPoly.isValid = True Then
+                                CurGeom = VGisPoly
+                                Ret.Add(VGisPoly)
                             End If
 
                         Case geomValisType.Raster
@@ -1325,7 +1325,7 @@ Partial Public Class DwgConnect
 
             'Then create base line geometry in AutoCAD
             If WrkPunkte IsNot Nothing AndAlso WrkPunkte.Count > 1 Then
-                Dim pColl3d3d As New Autodesk.AutoCAD.Geometry.Point3dCollection
+                Dim PntColl3d As New Autodesk.AutoCAD.Geometry.Point3dCollection
                 Dim LineIsClosed As Boolean = False
                 Dim LineHasZ As Boolean = False
                 For Each ValisPntRow As DataRow In WrkPunkte
@@ -1337,15 +1337,15 @@ Partial Public Class DwgConnect
                     If ValZ <> -999 AndAlso ValZ <> 0.0# Then LineHasZ = True
                     If ValZ = -999 Then ValZ = 0.0#
                     'Collection unbedingt notwendig weil evtl. kein gültiger punkt vorhanden ist oder aber linie geschlossen ist (letzter Punkt=Erster punkt) und Z-Wert nicht von allen sonst übereinstimmt
-                    pColl3d3d.Add(New Autodesk.AutoCAD.Geometry.Point3d(Val(ValisPntRow.Item("X")), Val(ValisPntRow.Item("Y")), ValZ))
+                    PntColl3d.Add(New Autodesk.AutoCAD.Geometry.Point3d(Val(ValisPntRow.Item("X")), Val(ValisPntRow.Item("Y")), ValZ))
                 Next
 
-                Dim PntStart As Autodesk.AutoCAD.Geometry.Point3d = pColl3d3d.Item(0)
+                Dim PntStart As Autodesk.AutoCAD.Geometry.Point3d = PntColl3d.Item(0)
                 ' A closing point within tolerance of the start is removed and the Closed flag is
                 ' used instead, so no vertex is doubled. Example: 5 points whose last equals the
                 ' first give a closed polyline with 4 vertices.
-                If PntStart.DistanceTo(pColl3d3d.Item(pColl3d3d.Count - 1)) < TORTERIOGisGlobals.Tolerance Then
-                    pColl3d3d.RemoveAt(pColl3d3d.Count - 1) 'last pnt is same as first so delete it
+                If PntStart.DistanceTo(PntColl3d.Item(PntColl3d.Count - 1)) < TORTERIOGisGlobals.Tolerance Then
+                    PntColl3d.RemoveAt(PntColl3d.Count - 1) 'last pnt is same as first so delete it
                     LineIsClosed = True
                 End If
 
@@ -1353,12 +1353,12 @@ Partial Public Class DwgConnect
                 Dim BaseEnt As Autodesk.AutoCAD.DatabaseServices.Entity = Nothing
 
                 If LineHasZ = True Then
-                    Dim myPoly3 As New Autodesk.AutoCAD.DatabaseServices.Polyline3d(Autodesk.AutoCAD.DatabaseServices.Poly3dType.SimplePoly, pColl3d3d, LineIsClosed)
+                    Dim myPoly3 As New Autodesk.AutoCAD.DatabaseServices.Polyline3d(Autodesk.AutoCAD.DatabaseServices.Poly3dType.SimplePoly, PntColl3d, LineIsClosed)
                     BaseEnt = myPoly3
                 Else
                     Dim myPoly2 As New Autodesk.AutoCAD.DatabaseServices.Polyline()
                     Dim CntVert As Integer = 0
-                    For Each myPnt As Autodesk.AutoCAD.Geometry.Point3d In pColl3d3d
+                    For Each myPnt As Autodesk.AutoCAD.Geometry.Point3d In PntColl3d
                         myPoly2.AddVertexAt(CntVert, New Autodesk.AutoCAD.Geometry.Point2d(myPnt.X, myPnt.Y), 0, 0, 0)
                         CntVert += 1
                     Next

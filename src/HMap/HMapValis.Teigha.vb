@@ -30,16 +30,16 @@ Partial Public Class HMapValis
             If Not ObjTypeFields Is Nothing Then
                 If ObjTypeFields.Rows.Count > 0 Then
                     ' Guuut
-                    For Each DataRow As DataRow In ObjTypeFields.Rows
+                    For Each FieldRow As DataRow In ObjTypeFields.Rows
                         ' Only fields whose OBJTYP_ID equals this object type's ID are taken, so
                         ' the table may hold the fields of all object types.
-                        If CInt(DataRow("OBJTYP_ID")) = HMapObjectTypeOBJTYP_ID Then
+                        If CInt(FieldRow("OBJTYP_ID")) = HMapObjectTypeOBJTYP_ID Then
                             ' OK, related HMapObjectType found
                             Dim ValType As Type = GetType(Object)
                             ' TYP 0, 1, 4 and 10 map to Double, String, Integer and DateTime. Any
                             ' other code adds a notice, but the field is still added below with
                             ' type Object.
-                            Select Case CInt(DataRow("TYP"))
+                            Select Case CInt(FieldRow("TYP"))
                                 Case 0
                                     ValType = GetType(Double)
                                 Case 1
@@ -49,20 +49,19 @@ Partial Public Class HMapValis
                                 Case 10
                                     ValType = GetType(DateTime)
                                 Case 11
-                                    TORTERIOTools.TORTERIOMessaging.MessageAdd2("Table..OBJEKTTYPFELD/TYP.." & DataRow("TYP").ToString & " not implemented yet.", Nothing, TORTERIOTools.TORTERIOMessaging.MsgTypes.All, False, Nothing)
+                                    TORTERIOTools.TORTERIOMessaging.MessageAdd2("Table..OBJEKTTYPFELD/TYP.." & FieldRow("TYP").ToString & " not implemented yet.", Nothing, TORTERIOTools.TORTERIOMessaging.MsgTypes.All, False, Nothing)
                                 Case Else
-                                    TORTERIOTools.TORTERIOMessaging.MessageAdd2("Table..OBJEKTTYPFELD/TYP.." & DataRow("TYP").ToString & " not implemented yet.", Nothing, TORTERIOTools.TORTERIOMessaging.MsgTypes.All, False, Nothing)
+                                    TORTERIOTools.TORTERIOMessaging.MessageAdd2("Table..OBJEKTTYPFELD/TYP.." & FieldRow("TYP").ToString & " not implemented yet.", Nothing, TORTERIOTools.TORTERIOMessaging.MsgTypes.All, False, Nothing)
                             End Select
 
                             'Be prepared, that the Format-Element contains more Stuff than just 
                             '<PV-Name> or <Attribut>. This Stuff is later used as control-information.
-                            Dim format As String = ""
                             ' Example: MSK "A", WERT "5", ROW 2, COL 3 give
                             ' "MSK:A|||WERT:5|||ROW:2|||COL:3". A DBNull column gives an empty
                             ' part after its key.
-                            format = "MSK:" & DataRow("MSK").ToString & "|||WERT:" & DataRow("WERT").ToString & "|||ROW:" & DataRow("ROW").ToString & "|||COL:" & DataRow("COL").ToString
+                            Dim format As String = "MSK:" & FieldRow("MSK").ToString & "|||WERT:" & FieldRow("WERT").ToString & "|||ROW:" & FieldRow("ROW").ToString & "|||COL:" & FieldRow("COL").ToString
 
-                            AddProperty(DataRow("NAME").ToString, DataRow("NAME").ToString, ValType, format, DataRow("WERT").ToString, "", Nothing, Nothing)
+                            AddProperty(FieldRow("NAME").ToString, FieldRow("NAME").ToString, ValType, format, FieldRow("WERT").ToString, "", Nothing, Nothing)
 
                         End If
                     Next

@@ -36,16 +36,14 @@ Partial Public Class HMapValis
                             Case 11 : MessageAdd2("Table..OBJEKTTYPFELD/TYP.." & r.Item("TYP").ToString & " not implemented yet.", Nothing, MsgTypes.Undefined, False, Nothing)
                             Case Else : MessageAdd2("Table..OBJEKTTYPFELD/TYP.." & r.Item("TYP").ToString & " not implemented yet.", Nothing, MsgTypes.Undefined, False, Nothing)
                         End Select
-                        Dim s2 As String = ""
                         ' MSK "A", WERT "5", ROW 2, COL 3 gives "MSK:A|||WERT:5|||ROW:2|||COL:3".
-                        s2 = "MSK:" & r.Item("MSK").ToString & "|||" & _
+                        Dim format As String = "MSK:" & r.Item("MSK").ToString & "|||" & _
                             "WERT:" & r.Item("WERT").ToString & "|||" & _
                             "ROW:" & r.Item("ROW").ToString & "|||" & _
-                            "COL:" & r.Item("COL").ToString _
-                           & ""
+                            "COL:" & r.Item("COL").ToString
                         ' NAME is used as both property name and display name; WERT's text is the
                         ' initial value.
-                        AddProperty(r.Item("NAME").ToString, r.Item("NAME").ToString, aType, s2, r.Item("WERT").ToString, "", Nothing, Nothing)
+                        AddProperty(r.Item("NAME").ToString, r.Item("NAME").ToString, aType, format, r.Item("WERT").ToString, "", Nothing, Nothing)
                     End If
                 Next
             End If

@@ -324,7 +324,7 @@ Public Class ValisEnvironmentContent
         End Class
     End Class
 
-    ''' <summary>Text table, TEXTTAB.txt: code;height mm;width factor (empty = ValidDispRep_TextWidthFactorDefault).</summary>
+    ''' <summary>Text table, TEXTTAB.txt: code;height mm;width factor (empty = ValisDispRep_TextWidthFactorDefault).</summary>
     Public Class EnvSettingsFileItem_TEXTTAB
         Friend Const FileName As String = "TEXTTAB.txt"
 
@@ -332,7 +332,7 @@ Public Class ValisEnvironmentContent
             Inherits EnvSettingsItem
 
             Friend pHeight As Double
-            Friend pWidthFactor As Double = AppConstants.ValidDispRep_TextWidthFactorDefault
+            Friend pWidthFactor As Double = AppConstants.ValisDispRep_TextWidthFactorDefault
 
             Friend Shared Function fromFields(ByVal Fields() As String) As Item
                 If Fields.Length < 2 OrElse Fields.Length > 3 OrElse Fields(0) = "" Then Return Nothing
