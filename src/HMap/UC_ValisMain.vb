@@ -78,7 +78,7 @@ Public Class UC_ValisMain
     End Sub
 
 
-    Private Sub CHK_03_PanVisible_DbConnect_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CHK_03_PanVisible_DbConnectionDetails.CheckedChanged
+    Private Sub CHK_03_PanVisible_DbConnectionDetails_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CHK_03_PanVisible_DbConnectionDetails.CheckedChanged
         If CHK_03_PanVisible_DbConnectionDetails.Checked Then
             PAN_03_DbConnectionDetails.Height = L_03_DbConnectionDetails.Height + 1
         Else
@@ -89,7 +89,7 @@ Public Class UC_ValisMain
         My.Settings.Save()
     End Sub
 
-    Private Sub CHK_04_PanVisible_AsciiConfigDetails_CheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CHK_04_PanVisible_AsciiConfigDetails.CheckedChanged
+    Private Sub CHK_04_PanVisible_AsciiConfigDetails_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CHK_04_PanVisible_AsciiConfigDetails.CheckedChanged
         If CHK_04_PanVisible_AsciiConfigDetails.Checked Then
             PAN_04_AsciiConfigDetails.Height = L_04_AsciiConfigDetails.Height + 1
         Else
@@ -101,7 +101,7 @@ Public Class UC_ValisMain
     End Sub
 
 
-    Private Sub COMB_01_PlotViewSelect_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles COMB_01_DbSelect.SelectedIndexChanged, TS01_CMD_Refresh.Click
+    Private Sub COMB_01_DbSelect_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles COMB_01_DbSelect.SelectedIndexChanged, TS01_CMD_Refresh.Click
         Dim versionId As Integer = -1
         ' Entries have the form "Name [ID]". Text without "[" yields no ID.
         If COMB_01_DbSelect.Text.Contains("[") Then
@@ -263,7 +263,7 @@ Public Class UC_ValisMain
                             ' The prefix is NAME_V with NAME cut off its end. For example, NAME_V
                             ' "V_42_ROAD" and NAME "ROAD" give "V_42_". The first row that yields
                             ' a non-blank prefix fixes it for the whole refresh.
-                            If Not my.MySettings.Default.SQL_QueryFieldName_NAME_V Like Nothing Then
+                            If Not String.IsNullOrEmpty(My.Settings.SQL_QueryFieldName_NAME_V) Then
 
                                 tableNamePrefixVers = dr("NAME_V").ToString
                                 tableNamePrefixVers = Microsoft.VisualBasic.Left(tableNamePrefixVers, tableNamePrefixVers.Length - tableName.Length)
@@ -352,7 +352,7 @@ Public Class UC_ValisMain
     End Sub
 
 
-    Private Sub TREE_ObjectTypes_NodeMouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TREE_02_ObjectTypes.NodeMouseClick
+    Private Sub TREE_02_ObjectTypes_NodeMouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TREE_02_ObjectTypes.NodeMouseClick
         COMB_02_SelectedObjects.Items.Clear()
         If e.Node IsNot Nothing AndAlso e.Node.Tag IsNot Nothing Then
             ' The combo shows only the type name of the selected object.
@@ -552,9 +552,9 @@ Public Class UC_ValisMain
     End Sub
 
     ''' <summary>
-    ''' Handles LostFocus. Blank text is not saved, so the previous scale stays in effect.
+    ''' Blank text is not saved, so the previous scale stays in effect.
     ''' </summary>
-    Private Sub TXT_03_PlotViewTables_DrawScale_TextChanged(sender As System.Object, e As System.EventArgs) Handles TXT_03_PlotViewTables_DrawScale.LostFocus
+    Private Sub TXT_03_PlotViewTables_DrawScale_LostFocus(sender As System.Object, e As System.EventArgs) Handles TXT_03_PlotViewTables_DrawScale.LostFocus
         If Not String.IsNullOrWhiteSpace(TXT_03_PlotViewTables_DrawScale.Text) Then
             My.Settings.DRAW_ScaleTemp = TXT_03_PlotViewTables_DrawScale.Text
             My.Settings.Save()
@@ -569,7 +569,7 @@ Public Class UC_ValisMain
         Return
     End Sub
 
-    Private Sub CMD_11_ShowErrMsg_Click(sender As System.Object, e As System.EventArgs) Handles CMD_04_ShowErrMsg.Click
+    Private Sub CMD_04_ShowErrMsg_Click(sender As System.Object, e As System.EventArgs) Handles CMD_04_ShowErrMsg.Click
         ' Mark 0 shows all messages logged so far.
         Call TORTERIOMessaging.MessagesShow(0, TORTERIOMessaging.MsgTypes.All, Nothing, True, False)
         Return
@@ -580,7 +580,7 @@ Public Class UC_ValisMain
         DbConnect.importSQLs()
     End Sub
 
-    Private Sub TS01_MSy_PSn_Click(sender As Object, e As EventArgs) Handles TS01_MSy_PSn.Click, TS01_MSn_PSy.Click, TS01_MSy_PSy.Click
+    Private Sub TS01_ModelSpacePaperSpace_Click(sender As Object, e As EventArgs) Handles TS01_MSy_PSn.Click, TS01_MSn_PSy.Click, TS01_MSy_PSy.Click
         Dim tstiClick As ToolStripMenuItem = DirectCast(sender, ToolStripMenuItem)
 
         ' Matching is by item name. The numbers must agree with the Select Case in Load.
